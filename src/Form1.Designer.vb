@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents pb_main As System.Windows.Forms.PictureBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents ofd As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents sfd As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ms As System.Windows.Forms.MenuStrip
+    Friend WithEvents fms As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenDxFFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QuitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents rtf As System.Windows.Forms.CheckedListBox
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents p2 As System.Windows.Forms.Panel
+    Friend WithEvents tcent As System.Windows.Forms.ListBox
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents p3 As System.Windows.Forms.Panel
+    Friend WithEvents Button9 As System.Windows.Forms.Button
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents mlab As System.Windows.Forms.Label
+    Friend WithEvents Button10 As System.Windows.Forms.Button
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Button12 As System.Windows.Forms.Button
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents AboutMisaTroToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents VisitWebsiteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Button14 As System.Windows.Forms.Button
+    Friend WithEvents pbar As System.Windows.Forms.ProgressBar
+    Friend WithEvents ppan As System.Windows.Forms.Panel
+    Friend WithEvents pbt As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mi_sep As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mi_slot1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mi_slot2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mi_slot3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mi_slot4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mi_slot5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mi_slot6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mi_slot7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolsToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+End Class
