@@ -734,7 +734,7 @@ Partial Public Class Form1
         tcent.Items.RemoveAt(tcent.SelectedIndex)
         dsp_scrna(0, "")
     End Sub
-    Private Sub AboutArborQuestToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutArborQuestToolStripMenuItem.Click
+    Private Sub AboutArborQuestToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMisaTroToolStripMenuItem.Click
         Dim saz As String
         Dim spe As String
         spe = "About ArborTrail Plan Builder"

@@ -1,0 +1,93 @@
+Imports System.Reflection
+
+''' <summary>
+''' Reaches Form1's private members, writes the files a test reads, and answers the message boxes
+''' that a call shows.
+''' </summary>
+Module helpers
+
+    Private Const bf As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    Friend Function new_form() As dxf_convert.Form1
+        Dim f As New dxf_convert.Form1
+        f.Show()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    Friend Sub end_form(ByVal f As dxf_convert.Form1)
+        set_m(Nothing, "changes", False)
+        f.Close()
+        f.Dispose()
+    End Sub
+
+    ' a member of Form1, or of the routines module when f is Nothing
+    Friend Function get_m(ByVal f As Object, ByVal n As String) As Object
+        Dim t As Type = If(f Is Nothing, GetType(dxf_convert.Form1).Assembly.GetType("dxf_convert.routines"), f.GetType)
+        Dim fi As FieldInfo = t.GetField(n, bf)
+        If fi IsNot Nothing Then Return fi.GetValue(f)
+        Return t.GetProperty(n, bf).GetValue(f, Nothing)
+    End Function
+
+    Friend Sub set_m(ByVal f As Object, ByVal n As String, ByVal v As Object)
+        Dim t As Type = If(f Is Nothing, GetType(dxf_convert.Form1).Assembly.GetType("dxf_convert.routines"), f.GetType)
+        t.GetField(n, bf).SetValue(f, v)
+    End Sub
+
+    Friend Function run_m(ByVal f As Object, ByVal n As String, ByVal ParamArray a() As Object) As Object
+        Return f.GetType.GetMethod(n, bf).Invoke(f, a)
+    End Function
+
+    ' raises a click handler as the control would
+    Friend Sub click(ByVal f As Object, ByVal n As String)
+        run_m(f, n, Nothing, EventArgs.Empty)
+    End Sub
+
+    ' runs act, answering every message box it shows with ans; returns how many were shown
+    Friend Function answer(ByVal ans As DialogResult, ByVal act As Action) As Integer
+        Dim n As Integer = 0
+        Dim t As New Timer
+        t.Interval = 50
+        AddHandler t.Tick, Sub()
+                               For Each o As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                   If o.Modal Then
+                                       o.DialogResult = ans
+                                       n = n + 1
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            act()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+        Return n
+    End Function
+
+    ' a DXF file from its pairs, written one to a line; "|" separates them
+    Friend Function dxf_file(ByVal pairs As String) As String
+        Dim fn As String = IO.Path.GetTempFileName
+        IO.File.WriteAllText(fn, Replace(pairs, "|", vbCrLf) & vbCrLf)
+        Return fn
+    End Function
+
+    ' rows of kind k as (x1, y1, x2, y2)
+    Friend Function rows_of(ByVal f As Object, ByVal k As Short) As List(Of Double())
+        Dim ka As Short(,) = get_m(f, "lipoka")
+        Dim da As Double(,) = get_m(f, "lipod")
+        Dim r As New List(Of Double())
+        For i As Integer = 0 To get_m(f, "lipoo_total") - 1
+            If ka(0, i) = k Then r.Add(New Double() {da(0, i), da(1, i), da(2, i), da(3, i)})
+        Next
+        Return r
+    End Function
+
+    Friend Function import_dxf(ByVal f As Object, ByVal pairs As String) As Boolean
+        Dim ok As Boolean
+        answer(DialogResult.Yes, Sub() ok = run_m(f, "load_dxf_filaa", dxf_file(pairs)))
+        Return ok
+    End Function
+
+End Module
