@@ -73,6 +73,50 @@ Module helpers
         Return fn
     End Function
 
+    ' layers WALLS, TREES (a tree-centre layer) and OLD (off); on WALLS a circle, an ellipse circle,
+    ' a point, an insert and a line of each kind L, A, E; on TREES a circle, a point and an insert;
+    ' on OLD a polyline segment
+    Friend Const plan As String = _
+        "8812199|0|1000|11|0|0|30000|-40000|2500|0|0|" & _
+        "CIRCLE(C)|L0|X-1|Q-1|A1000|B2000|C500|END|" & _
+        "CIRCLE(C)|L1|X-1|Q-1|A8000|B-8000|C500|END|" & _
+        "CIRCLE(E)|L0|X-1|Q-1|A2000|B2000|C300|END|" & _
+        "POINT(P)|L0|X-1|Q-1|A3000|B-4000|END|" & _
+        "POINT(P)|L1|X-1|Q-1|A6000|B-1000|END|" & _
+        "INSERT(B)|L1|X-1|A5000|B-6000|U1|Q-1|V1|W0|Y0|END|" & _
+        "INSERT(B)|L0|X-1|A7000|B-3000|U1|Q-1|V1|W0|Y1|END|" & _
+        "LINE(L)|L0|X-1|Q-1|A0|B0|C30000|D-40000|E50000|END|" & _
+        "LINE(A)|L0|X-1|Q-1|A0|B0|C1000|D-1000|E1414|END|" & _
+        "LINE(E)|L0|X-1|Q-1|A0|B-1000|C1000|D-2000|E1414|END|" & _
+        "LINE(P)|L2|X-1|Q-1|A0|B0|C0|D-1000|E1000|END|" & _
+        "K3|LAYER|MWalls|NTrue|O7|END|LAYER|MTrees|NTrue|O3|END|LAYER|MOld|NFalse|O1|END|" & _
+        "P1|CLAYER|MTrees|END|ENDSTAK"
+
+    ' a form with the plan opened as Files > Open Plan Builder File... opens it
+    Friend Function plan_form() As dxf_convert.Form1
+        Dim f = new_form()
+        run_m(f, "loada_pb", dxf_file(plan))
+        Return f
+    End Function
+
+    ' counts of pixels of colour c in the drawing
+    Friend Function pixels(ByVal f As Object, ByVal c As Color) As Integer
+        Dim b As Bitmap = CType(get_m(f, "pb_main"), PictureBox).Image
+        Dim n As Integer = 0
+        For x As Integer = 0 To b.Width - 1
+            For y As Integer = 0 To b.Height - 1
+                If b.GetPixel(x, y).ToArgb = c.ToArgb Then n = n + 1
+            Next
+        Next
+        Return n
+    End Function
+
+    ' the drawn totals of dspar: lines, circles, points, inserts, then the tree-centre circles,
+    ' points and inserts
+    Friend Function totals(ByVal f As Object) As Integer()
+        Return New String() {"tota_linez", "tota_circlez", "tota_pointz", "tota_inserts", "tota_c_circlez", "tota_c_pointz", "tota_c_inserts"}.Select(Function(n) CInt(get_m(f, n))).ToArray
+    End Function
+
     ' rows of kind k as (x1, y1, x2, y2)
     Friend Function rows_of(ByVal f As Object, ByVal k As Short) As List(Of Double())
         Dim ka As Short(,) = get_m(f, "lipoka")
