@@ -105,19 +105,12 @@ Partial Public Class Form1
                     blk_bx(blk_total) = dxf_num(i, j, 10, 0)
                     blk_by(blk_total) = dxf_num(i, j, 20, 0)
                     blk_from(blk_total) = j
-                    Do While j < dxf_n
-                        If dxf_c(j) = 0 And UCase(dxf_v(j)) = "ENDBLK" Then Exit Do
-                        j = dxf_end(j)
-                    Loop
+                    j = dxf_find(j, "ENDBLK")
                     blk_to(blk_total) = j
                     blk_total = blk_total + 1
                 End If
                 If sect = "ENTITIES" And tp = "SECTION" Then
-                    k = j
-                    Do While k < dxf_n
-                        If dxf_c(k) = 0 And UCase(dxf_v(k)) = "ENDSEC" Then Exit Do
-                        k = dxf_end(k)
-                    Loop
+                    k = dxf_find(j, "ENDSEC")
                     dxf_ents(j, k)
                     j = k
                 End If
@@ -237,10 +230,10 @@ Partial Public Class Form1
                                 ' blocks are only exploded to 1 level
                                 error_count_nest = error_count_nest + 1
                             Else
-                                ek = UCase(dxf_get(i, j, 2, ""))
+                                tp = UCase(dxf_get(i, j, 2, ""))
                                 b = -1
                                 For k = 0 To blk_total - 1
-                                    If blk_name(k) = ek Then
+                                    If blk_name(k) = tp Then
                                         b = CShort(k)
                                         Exit For
                                     End If
@@ -388,6 +381,17 @@ Partial Public Class Form1
         Do While i < dxf_n
             If dxf_c(i) = 0 Then Exit Do
             i = i + 1
+        Loop
+        Return i
+    End Function
+
+    ''' <summary>
+    ''' The record named nam, from the record at pair i on.
+    ''' </summary>
+    Private Function dxf_find(ByVal i As Integer, ByVal nam As String) As Integer
+        Do While i < dxf_n
+            If UCase(dxf_v(i)) = nam Then Exit Do
+            i = dxf_end(i)
         Loop
         Return i
     End Function

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Reaches Form1's private members, writes the files a test reads, and answers the message boxes
 ''' that a call shows.
