@@ -278,212 +278,216 @@ Partial Public Class Form1
         s_count = 0
 
         sr = New IO.StreamReader(IO.File.Open(buv, IO.FileMode.Open))
-        tp = sr.ReadLine  ' project name
-        tp = sr.ReadLine ' max bounds
-        tp = sr.ReadLine ' drawing units
-        load_orga_unit = CShort(Val(tp))
-        ' The item count is clamped to between 0 and the file length. This keeps a bad header from
-        ' sizing the arrays beyond what the file could hold; ensure_lip_capacity grows them if the
-        ' count is too low.
-        tp = sr.ReadLine  ' set S to total_arkd_items
-        ' every item takes more than one byte of the file
-        against = CInt(Math.Max(0, Math.Min(Val(tp), CDbl(sr.BaseStream.Length))))
-        tp = sr.ReadLine ' C	0.8164209
-        tp = sr.ReadLine ' E	1
-        load_map_x1 = Val(tp)
-        tp = sr.ReadLine ' E	69.99882
-        load_map_x2 = Val(tp)
-        tp = sr.ReadLine ' F	49.99829
-        load_map_y1 = Val(tp)
-        tp = sr.ReadLine ' F	49.99829
-        load_map_y2 = Val(tp)
-        tp = sr.ReadLine ' T	0.0001
-        tp = sr.ReadLine ' G	0.0001
-        gp_int = 0
-        ReDim lipod(0 To 3, 0 To against)
-        ReDim lipoka(0 To 3, 0 To against)
-        ReDim lipos(0 To 1, 0 To against)
+        Try
+            tp = sr.ReadLine  ' project name
+            tp = sr.ReadLine ' max bounds
+            tp = sr.ReadLine ' drawing units
+            load_orga_unit = CShort(Val(tp))
+            ' The item count is clamped to between 0 and the file length. This keeps a bad header from
+            ' sizing the arrays beyond what the file could hold; ensure_lip_capacity grows them if the
+            ' count is too low.
+            tp = sr.ReadLine  ' set S to total_arkd_items
+            ' every item takes more than one byte of the file
+            against = CInt(Math.Max(0, Math.Min(Val(tp), CDbl(sr.BaseStream.Length))))
+            tp = sr.ReadLine ' C	0.8164209
+            tp = sr.ReadLine ' E	1
+            load_map_x1 = Val(tp)
+            tp = sr.ReadLine ' E	69.99882
+            load_map_x2 = Val(tp)
+            tp = sr.ReadLine ' F	49.99829
+            load_map_y1 = Val(tp)
+            tp = sr.ReadLine ' F	49.99829
+            load_map_y2 = Val(tp)
+            tp = sr.ReadLine ' T	0.0001
+            tp = sr.ReadLine ' G	0.0001
+            gp_int = 0
+            ReDim lipod(0 To 3, 0 To against)
+            ReDim lipoka(0 To 3, 0 To against)
+            ReDim lipos(0 To 1, 0 To against)
 
-        ' x5 is left out of this reset, so the first item keeps whatever x5 held before the call.
-        x1 = 0 : y1 = 0 : x2 = 0 : y2 = 0 : x3 = 0 : y3 = 0 : x4 = -1 : y4 = 0 : z1 = 0
+            ' x5 is left out of this reset, so the first item keeps whatever x5 held before the call.
+            x1 = 0 : y1 = 0 : x2 = 0 : y2 = 0 : x3 = 0 : y3 = 0 : x4 = -1 : y4 = 0 : z1 = 0
 
-        ' The loop ends only at a line reading ENDSTAK. Lines are trimmed and upper-cased, so
-        ' matching ignores case and surrounding spaces.
-        Do
-            tp = Trim(sr.ReadLine)
-            tp = tp.ToUpper
-            ' new item found
-            ' check for start of ARKD item
-            ' what are we looking at?
-            ' if variable state is 0
-            If Len(tp) = 7 Then
-                ' This is tested before the state, so ENDSTAK ends the read even in the middle of
-                ' an item.
-                If Mid(tp, 1, 7) = "ENDSTAK" Then
-                    Exit Do
-                End If
-            End If
-            If state = 0 Then
-                ' we are looking at a new item
-                ' try to determine what it is and if it is worth
-                ' looking at
-                ' set state to found item in dxf file
-                If Len(tp) = 9 Then
-                    If Mid(tp, 1, 9) = "CIRCLE(C)" Then state = 10
-                    If Mid(tp, 1, 9) = "CIRCLE(E)" Then state = 11
-                    If Mid(tp, 1, 9) = "CIRCLE(P)" Then state = 12
-                    If Mid(tp, 1, 9) = "INSERT(B)" Then state = 50
-                End If
+            ' The loop ends at a line reading ENDSTAK, or at the end of a file cut short. Lines are
+            ' trimmed and upper-cased, so matching ignores case and surrounding spaces.
+            Do
+                If sr.EndOfStream Then Exit Do
+                tp = Trim(sr.ReadLine)
+                tp = tp.ToUpper
+                ' new item found
+                ' check for start of ARKD item
+                ' what are we looking at?
+                ' if variable state is 0
                 If Len(tp) = 7 Then
-                    If Mid(tp, 1, 7) = "LINE(L)" Then state = 20
-                    If Mid(tp, 1, 7) = "LINE(E)" Then state = 21
-                    If Mid(tp, 1, 7) = "LINE(A)" Then state = 22
-                    If Mid(tp, 1, 7) = "LINE(P)" Then state = 23
-                End If
-                If Len(tp) = 8 Then
-                    If Mid(tp, 1, 8) = "POINT(P)" Then state = 30
-                End If
-                If Len(tp) = 5 Then
-                    If Mid(tp, 1, 5) = "LAYER" Then state = 4
-                End If
-                If Len(tp) = 6 Then
-                    If Mid(tp, 1, 6) = "CLAYER" Then state = 5
-                End If
-                ' K gives the layer count and reallocates the layer arrays, throwing away any
-                ' layers read earlier.
-                If Mid(tp, 1, 1) = "K" Then
-                    dxf_inx1 = 0
-                    total_nlayers = CShort(Val(Mid(tp, 2)))
-                    If total_nlayers < 0 Then total_nlayers = 0
-                    ' counter = layer_no
-                    ReDim nlayers(0 To total_nlayers)
-                    ReDim nlayers_stata(0 To total_nlayers)
-                    ReDim nlayers_count(0 To total_nlayers)
-                End If
-                ' POINT(P) also starts with P, so it resets gp_int2 as well as setting state 30.
-                If Mid(tp, 1, 1) = "P" Then
-                    gp_int2 = 0
-                End If
-            Else
-                ' have found the first record of an ARKD item
-                ' first test for END
-                If Mid(tp, 1, 3) = "END" Then
-                    ' Any line beginning with END closes the current item.
-                    If state <> 0 Then
-                        ' Called for layer records too, although only drawing items take a slot.
-                        ensure_lip_capacity(gp_int)
-                        ' ok, write the first variable only
-                        ' actually, this varies not only in color
-                        ' but also in linetype etc but we will limit
-                        ' the data to color and linetype for the moment
-                        If state = 4 Then
-
-                            ' More layer records than K announced are still kept, because the
-                            ' layer arrays grow one slot at a time.
-                            If nlayers Is Nothing OrElse dxf_inx1 > nlayers.GetUpperBound(0) Then
-                                ReDim Preserve nlayers(0 To dxf_inx1)
-                                ReDim Preserve nlayers_stata(0 To dxf_inx1)
-                                ReDim Preserve nlayers_count(0 To dxf_inx1)
-                            End If
-                            nlayers(dxf_inx1) = fayer
-                            nlayers_stata(dxf_inx1) = lxcenter
-                            nlayers_count(dxf_inx1) = CInt(x1)
-                            dxf_inx1 = dxf_inx1 + 1
-                        End If
-                        If state = 5 Then
-                            tcent.Items.Add(fayer)
-                        End If
-                        If state = 10 Or state = 11 Or state = 12 Then
-                            If state = 11 Then s_count = s_count + 1
-                            ' CShort throws OverflowException for layer, X or Q values outside
-                            ' -32768 to 32767.
-                            lipoka(0, gp_int) = CShort(state)
-                            lipoka(1, gp_int) = CShort(y3)    ' layer
-                            lipoka(2, gp_int) = CShort(x4)
-                            lipoka(3, gp_int) = CShort(x5)
-                            ' line type
-                            lipod(0, gp_int) = x1
-                            lipod(1, gp_int) = y1
-                            lipod(2, gp_int) = x2
-                            lipod(3, gp_int) = 0
-                            gp_int = gp_int + 1
-                        End If
-                        If state = 30 Then
-                            lipoka(0, gp_int) = CShort(state)
-                            lipoka(1, gp_int) = CShort(y3)    ' layer
-                            lipoka(2, gp_int) = CShort(x4)
-                            lipoka(3, gp_int) = CShort(x5)
-                            ' line type
-                            lipod(0, gp_int) = x1
-                            lipod(1, gp_int) = y1
-                            lipod(2, gp_int) = 0 ' x2
-                            lipod(3, gp_int) = 0 ' y2
-
-                            gp_int = gp_int + 1
-                        End If
-                        If state = 20 Or state = 21 Or state = 22 Or state = 23 Then
-                            lipoka(0, gp_int) = CShort(state)
-                            lipoka(1, gp_int) = CShort(y3)    ' layer
-                            lipoka(2, gp_int) = CShort(x4)
-                            lipoka(3, gp_int) = CShort(x5)
-                            ' line type
-                            lipod(0, gp_int) = x1
-                            lipod(1, gp_int) = y1
-                            lipod(2, gp_int) = x2
-                            lipod(3, gp_int) = y2
-                            ' For lines, the E field goes to lipos(0). For inserts, W and Y go to
-                            ' lipos(0) and lipos(1).
-                            lipos(0, gp_int) = CSng(x3)
-                            gp_int = gp_int + 1
-                        End If
-                        If state = 50 Then
-                            lipoka(0, gp_int) = CShort(state)
-                            lipoka(1, gp_int) = CShort(y3)    ' layer
-                            lipoka(2, gp_int) = CShort(x4)
-                            lipoka(3, gp_int) = CShort(x5)
-                            ' line type
-                            lipod(0, gp_int) = x1
-                            lipod(1, gp_int) = y1
-                            lipod(2, gp_int) = x2
-                            lipod(3, gp_int) = y2
-                            lipos(0, gp_int) = CSng(y4)
-                            lipos(1, gp_int) = CSng(z1)
-
-                            gp_int = gp_int + 1
-                            error_count = error_count + 1
-                        End If
+                    ' This is tested before the state, so ENDSTAK ends the read even in the middle of
+                    ' an item.
+                    If Mid(tp, 1, 7) = "ENDSTAK" Then
+                        Exit Do
                     End If
-                    ' reset state
-                    x1 = 0 : y1 = 0 : x2 = 0 : y2 = 0 : x3 = 0 : x5 = -33 : y3 = 0 : x4 = -1 : y4 = 0 : z1 = 0
-                    ' The reset before this line gives fields missing from the next item these
-                    ' defaults: X reads as -1 and Q as -33.
-                    state = 0
-                Else
-                    ' A and O both write x1, C and U both write x2, and D and V both write y2.
-                    ' When both letters of a pair appear, the later line wins.
-                    If Mid(tp, 1, 1) = "A" Then x1 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "B" Then y1 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "C" Then x2 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "D" Then y2 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "E" Then x3 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "L" Then y3 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "X" Then x4 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "Q" Then x5 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "M" Then fayer = Mid(tp, 2)
-                    ' CBool throws InvalidCastException unless the text is a boolean word or a
-                    ' number.
-                    If Mid(tp, 1, 1) = "N" Then lxcenter = CBool(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "O" Then x1 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "U" Then x2 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "V" Then y2 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "W" Then y4 = Val(Mid(tp, 2))
-                    If Mid(tp, 1, 1) = "Y" Then z1 = Val(Mid(tp, 2))
                 End If
-            End If
+                If state = 0 Then
+                    ' we are looking at a new item
+                    ' try to determine what it is and if it is worth
+                    ' looking at
+                    ' set state to found item in dxf file
+                    If Len(tp) = 9 Then
+                        If Mid(tp, 1, 9) = "CIRCLE(C)" Then state = 10
+                        If Mid(tp, 1, 9) = "CIRCLE(E)" Then state = 11
+                        If Mid(tp, 1, 9) = "CIRCLE(P)" Then state = 12
+                        If Mid(tp, 1, 9) = "INSERT(B)" Then state = 50
+                    End If
+                    If Len(tp) = 7 Then
+                        If Mid(tp, 1, 7) = "LINE(L)" Then state = 20
+                        If Mid(tp, 1, 7) = "LINE(E)" Then state = 21
+                        If Mid(tp, 1, 7) = "LINE(A)" Then state = 22
+                        If Mid(tp, 1, 7) = "LINE(P)" Then state = 23
+                    End If
+                    If Len(tp) = 8 Then
+                        If Mid(tp, 1, 8) = "POINT(P)" Then state = 30
+                    End If
+                    If Len(tp) = 5 Then
+                        If Mid(tp, 1, 5) = "LAYER" Then state = 4
+                    End If
+                    If Len(tp) = 6 Then
+                        If Mid(tp, 1, 6) = "CLAYER" Then state = 5
+                    End If
+                    ' K gives the layer count and reallocates the layer arrays, throwing away any
+                    ' layers read earlier.
+                    If Mid(tp, 1, 1) = "K" Then
+                        dxf_inx1 = 0
+                        total_nlayers = CShort(Val(Mid(tp, 2)))
+                        If total_nlayers < 0 Then total_nlayers = 0
+                        ' counter = layer_no
+                        ReDim nlayers(0 To total_nlayers)
+                        ReDim nlayers_stata(0 To total_nlayers)
+                        ReDim nlayers_count(0 To total_nlayers)
+                    End If
+                    ' POINT(P) also starts with P, so it resets gp_int2 as well as setting state 30.
+                    If Mid(tp, 1, 1) = "P" Then
+                        gp_int2 = 0
+                    End If
+                Else
+                    ' have found the first record of an ARKD item
+                    ' first test for END
+                    If Mid(tp, 1, 3) = "END" Then
+                        ' Any line beginning with END closes the current item.
+                        If state <> 0 Then
+                            ' Called for layer records too, although only drawing items take a slot.
+                            ensure_lip_capacity(gp_int)
+                            ' ok, write the first variable only
+                            ' actually, this varies not only in color
+                            ' but also in linetype etc but we will limit
+                            ' the data to color and linetype for the moment
+                            If state = 4 Then
 
-        Loop
+                                ' More layer records than K announced are still kept, because the
+                                ' layer arrays grow one slot at a time.
+                                If nlayers Is Nothing OrElse dxf_inx1 > nlayers.GetUpperBound(0) Then
+                                    ReDim Preserve nlayers(0 To dxf_inx1)
+                                    ReDim Preserve nlayers_stata(0 To dxf_inx1)
+                                    ReDim Preserve nlayers_count(0 To dxf_inx1)
+                                End If
+                                nlayers(dxf_inx1) = fayer
+                                nlayers_stata(dxf_inx1) = lxcenter
+                                nlayers_count(dxf_inx1) = CInt(x1)
+                                dxf_inx1 = dxf_inx1 + 1
+                            End If
+                            If state = 5 Then
+                                tcent.Items.Add(fayer)
+                            End If
+                            If state = 10 Or state = 11 Or state = 12 Then
+                                If state = 11 Then s_count = s_count + 1
+                                ' CShort throws OverflowException for layer, X or Q values outside
+                                ' -32768 to 32767.
+                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(1, gp_int) = CShort(y3)    ' layer
+                                lipoka(2, gp_int) = CShort(x4)
+                                lipoka(3, gp_int) = CShort(x5)
+                                ' line type
+                                lipod(0, gp_int) = x1
+                                lipod(1, gp_int) = y1
+                                lipod(2, gp_int) = x2
+                                lipod(3, gp_int) = 0
+                                gp_int = gp_int + 1
+                            End If
+                            If state = 30 Then
+                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(1, gp_int) = CShort(y3)    ' layer
+                                lipoka(2, gp_int) = CShort(x4)
+                                lipoka(3, gp_int) = CShort(x5)
+                                ' line type
+                                lipod(0, gp_int) = x1
+                                lipod(1, gp_int) = y1
+                                lipod(2, gp_int) = 0 ' x2
+                                lipod(3, gp_int) = 0 ' y2
 
-        sr.Close()
+                                gp_int = gp_int + 1
+                            End If
+                            If state = 20 Or state = 21 Or state = 22 Or state = 23 Then
+                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(1, gp_int) = CShort(y3)    ' layer
+                                lipoka(2, gp_int) = CShort(x4)
+                                lipoka(3, gp_int) = CShort(x5)
+                                ' line type
+                                lipod(0, gp_int) = x1
+                                lipod(1, gp_int) = y1
+                                lipod(2, gp_int) = x2
+                                lipod(3, gp_int) = y2
+                                ' For lines, the E field goes to lipos(0). For inserts, W and Y go to
+                                ' lipos(0) and lipos(1).
+                                lipos(0, gp_int) = CSng(x3)
+                                gp_int = gp_int + 1
+                            End If
+                            If state = 50 Then
+                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(1, gp_int) = CShort(y3)    ' layer
+                                lipoka(2, gp_int) = CShort(x4)
+                                lipoka(3, gp_int) = CShort(x5)
+                                ' line type
+                                lipod(0, gp_int) = x1
+                                lipod(1, gp_int) = y1
+                                lipod(2, gp_int) = x2
+                                lipod(3, gp_int) = y2
+                                lipos(0, gp_int) = CSng(y4)
+                                lipos(1, gp_int) = CSng(z1)
+
+                                gp_int = gp_int + 1
+                                error_count = error_count + 1
+                            End If
+                        End If
+                        ' reset state
+                        x1 = 0 : y1 = 0 : x2 = 0 : y2 = 0 : x3 = 0 : x5 = -33 : y3 = 0 : x4 = -1 : y4 = 0 : z1 = 0
+                        ' The reset before this line gives fields missing from the next item these
+                        ' defaults: X reads as -1 and Q as -33.
+                        state = 0
+                    Else
+                        ' A and O both write x1, C and U both write x2, and D and V both write y2.
+                        ' When both letters of a pair appear, the later line wins.
+                        If Mid(tp, 1, 1) = "A" Then x1 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "B" Then y1 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "C" Then x2 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "D" Then y2 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "E" Then x3 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "L" Then y3 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "X" Then x4 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "Q" Then x5 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "M" Then fayer = Mid(tp, 2)
+                        ' CBool throws InvalidCastException unless the text is a boolean word or a
+                        ' number.
+                        If Mid(tp, 1, 1) = "N" Then lxcenter = CBool(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "O" Then x1 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "U" Then x2 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "V" Then y2 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "W" Then y4 = Val(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "Y" Then z1 = Val(Mid(tp, 2))
+                    End If
+                End If
+
+            Loop
+        Finally
+            ' the file is closed even when a bad value throws mid-read
+            sr.Close()
+        End Try
         lipoo_total = gp_int
         Return True 'brim ok
 

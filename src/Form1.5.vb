@@ -50,6 +50,7 @@ Partial Public Class Form1
             If load_map_x1 = 0 And load_map_y1 = 0 And load_map_x2 = 0 And load_map_y2 = 0 Then
                 plab.Text = ""
                 plab.Refresh()
+                map_running = False
                 Return
             End If
         End If

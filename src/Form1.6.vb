@@ -107,14 +107,15 @@ Partial Public Class Form1
         oapp_path = Reflection.Assembly.GetExecutingAssembly.Location
         oapp_path = remove_filename(oapp_path)
         changes = False
-        ' The settings folder is looked up with mode 0 first, then mode 1. The form closes if both
-        ' return empty.
+        ' The settings folder is looked up with mode 0 first, then mode 1. The form closes, and the
+        ' prefs are neither loaded nor saved, if both return empty.
         napp_path = get_napp_path(0, "\PlanBuilder")
         If napp_path = "" Then
             napp_path = get_napp_path(1, "\PlanBuilder")
             If napp_path = "" Then
                 MsgBox("Can not create Settings Folder", MsgBoxStyle.Critical)
                 Me.Close()
+                Exit Sub
             End If
         End If
         clr_file_log()
@@ -278,6 +279,8 @@ Partial Public Class Form1
     End Sub
     Private Sub save_prefs()
         Dim cas2_short As Short
+        ' no settings folder, so nothing is saved
+        If napp_path = "" Then Exit Sub
         ' FileMode.Create replaces any existing prefs file.
         sw = New StreamWriter(File.Open(napp_path & "planbuilder_prefs.txt", FileMode.Create))
         sw.WriteLine(pbpref_id)
@@ -694,10 +697,8 @@ Partial Public Class Form1
             x1 = x1 * pzoom_rate
             y1 = y1 * pzoom_rate
 
-            pview_x = pview_x + x1
-            pview_y = pview_y + y1
-            ' The view has already moved by x1 and y1 before this test, and each branch below adds
-            ' the same delta again before redrawing.
+            ' The view moves by x1 and y1 once, in the branch below; no movement at all skips the
+            ' redraw.
             If pview_x = pview_x + x1 Then
                 If pview_y = pview_y + y1 Then Exit Sub
                 pview_x = pview_x + x1

@@ -41,6 +41,14 @@ Public Class navigation_tests
         near(z0 * 1.4, zoom())
         click(f, "Button10_Click")
         near(z0, zoom())
+        ' a middle-button drag moves the view with the cursor
+        mouse("pb_main_MouseDown", MouseButtons.Middle, 100, 100, 0)
+        mouse("pb_main_MouseMove", MouseButtons.Middle, 110, 120, 0)
+        near(15000 - 10 * z0, cx())
+        near(-18750 - 20 * z0, cy())
+        mouse("pb_main_MouseUp", MouseButtons.Middle, 110, 120, 0)
+        near(15000 - 10 * z0, cx())
+        click(f, "Button10_Click")
         ' Pick Centre: the picked point becomes the centre, zoomed in
         Dim w2 As Integer = CInt(get_m(f, "m_bit_width")) / 2, h2 As Integer = CInt(get_m(f, "m_bit_height")) / 2
         click(f, "Button9_Click")

@@ -21,6 +21,20 @@ Public Class plan_file_tests
         Assert.Equal(New String() {"TREES"}, CType(get_m(f, "tcent"), ListBox).Items.Cast(Of String).ToArray)
         Assert.Equal(New Double() {0, 30000, -40000, 2500}, New String() {"load_map_x1", "load_map_x2", "load_map_y1", "load_map_y2"}.Select(Function(n) CDbl(get_m(f, n))).ToArray)
         Assert.Equal(CShort(1000), get_m(f, "load_orga_unit"))
+        ' a file cut short before ENDSTAK ends the read at its end, and leaves the file free
+        Dim cut As String = dxf_file(Left(plan, InStr(plan, "|K3|") - 1))
+        Dim t As New Threading.Thread(Sub() run_m(f, "load_pb_file", cut))
+        t.Start()
+        Dim ended As Boolean = t.Join(20000)
+        If Not ended Then t.Abort()
+        Assert.True(ended)
+        Assert.Equal(11, get_m(f, "lipoo_total"))
+        IO.File.Delete(cut)
+        ' a plan with no extent draws nothing, and the next plan opened draws again
+        run_m(f, "loada_pb", dxf_file(Replace(plan, "0|0|30000|-40000|2500", "0|0|0|0|0")))
+        Assert.Equal(0, totals(f).Sum)
+        run_m(f, "loada_pb", dxf_file(plan))
+        Assert.Equal(3, totals(f)(0))
         end_form(f)
     End Sub
 
