@@ -21,7 +21,7 @@ Public Class plan_file_tests
         Assert.Equal(New String() {"TREES"}, CType(get_m(f, "tcent"), ListBox).Items.Cast(Of String).ToArray)
         Assert.Equal(New Double() {0, 30000, -40000, 2500}, New String() {"load_map_x1", "load_map_x2", "load_map_y1", "load_map_y2"}.Select(Function(n) CDbl(get_m(f, n))).ToArray)
         Assert.Equal(CShort(1000), get_m(f, "load_orga_unit"))
-        ' a file cut short before ENDSTAK ends the read at its end, and leaves the file free
+        ' a file cut short before ENDSTAK ends the read at its end (on a thread, so a hang fails)
         Dim cut As String = dxf_file(Left(plan, InStr(plan, "|K3|") - 1))
         Dim t As New Threading.Thread(Sub() run_m(f, "load_pb_file", cut))
         t.Start()
