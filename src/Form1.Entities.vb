@@ -90,7 +90,7 @@ Partial Public Class Form1
         ' show important selected layer
         If rtf.SelectedIndex >= 0 Then
             llab.Text = llab.Text & nlayers(rtf.SelectedIndex) & nl
-            llab.Text = llab.Text & "Entities: " & CStr(nlayers_count(rtf.SelectedIndex))
+            llab.Text = llab.Text & "Entities: " & nlayers_count(rtf.SelectedIndex)
         End If
 
         ' World to screen: subtract the view centre, divide by the zoom and shift by half the
@@ -157,7 +157,7 @@ Partial Public Class Form1
                         If dc > 4000 Then
                             dc = 4000
                         End If
-                        plab.Text = CStr(gp_int) & "/" & CStr(lipoo_total)
+                        plab.Text = gp_int & "/" & lipoo_total
                         pb_main.Refresh()
                     End If
                 End If
@@ -211,7 +211,7 @@ Partial Public Class Form1
         sw = New StreamWriter(File.Open(cux, FileMode.Create))
         sw.WriteLine(psx_file_id)
         sw.WriteLine(0)
-        sw.WriteLine(CInt(load_orga_unit)) ' orig
+        sw.WriteLine(load_orga_unit) ' orig
         ' The count written here is lipoo_total, which includes rows of types the loop below does
         ' not write, such as erased type 0 and types 19 and 40.
         sw.WriteLine(lipoo_total)
@@ -239,14 +239,14 @@ Partial Public Class Form1
                 If cas1_short = 23 Then
                     sw.WriteLine("LINE(P)")
                 End If
-                sw.WriteLine("L" & CStr(lipoka(1, gp_int)))
-                sw.WriteLine("X" & CStr(lipoka(2, gp_int)))
-                sw.WriteLine("Q" & CStr(lipoka(3, gp_int)))
-                sw.WriteLine("A" & CStr(lipod(0, gp_int)))
-                sw.WriteLine("B" & CStr(lipod(1, gp_int)))
-                sw.WriteLine("C" & CStr(lipod(2, gp_int)))
-                sw.WriteLine("D" & CStr(lipod(3, gp_int)))
-                sw.WriteLine("E" & CStr(lipos(0, gp_int)))
+                sw.WriteLine("L" & lipoka(1, gp_int))
+                sw.WriteLine("X" & lipoka(2, gp_int))
+                sw.WriteLine("Q" & lipoka(3, gp_int))
+                sw.WriteLine("A" & lipod(0, gp_int))
+                sw.WriteLine("B" & lipod(1, gp_int))
+                sw.WriteLine("C" & lipod(2, gp_int))
+                sw.WriteLine("D" & lipod(3, gp_int))
+                sw.WriteLine("E" & lipos(0, gp_int))
                 sw.WriteLine("END")
             End If
             If cas1_short = 10 Or cas1_short = 11 Or cas1_short = 12 Then
@@ -259,38 +259,38 @@ Partial Public Class Form1
                 If cas1_short = 12 Then
                     sw.WriteLine("CIRCLE(P)")
                 End If
-                sw.WriteLine("L" & CStr(lipoka(1, gp_int)))
-                sw.WriteLine("X" & CStr(lipoka(2, gp_int)))
-                sw.WriteLine("Q" & CStr(lipoka(3, gp_int)))
-                sw.WriteLine("A" & CStr(lipod(0, gp_int)))
-                sw.WriteLine("B" & CStr(lipod(1, gp_int)))
-                sw.WriteLine("C" & CStr(lipod(2, gp_int)))
+                sw.WriteLine("L" & lipoka(1, gp_int))
+                sw.WriteLine("X" & lipoka(2, gp_int))
+                sw.WriteLine("Q" & lipoka(3, gp_int))
+                sw.WriteLine("A" & lipod(0, gp_int))
+                sw.WriteLine("B" & lipod(1, gp_int))
+                sw.WriteLine("C" & lipod(2, gp_int))
                 sw.WriteLine("END")
             End If
             If cas1_short = 50 Then
                 If cas1_short = 50 Then
                     sw.WriteLine("INSERT(B)")
                 End If
-                sw.WriteLine("L" & CStr(lipoka(1, gp_int)))
-                sw.WriteLine("X" & CStr(lipoka(2, gp_int)))
-                sw.WriteLine("A" & CStr(lipod(0, gp_int)))
-                sw.WriteLine("B" & CStr(lipod(1, gp_int)))
-                sw.WriteLine("U" & CStr(lipod(2, gp_int)))
-                sw.WriteLine("Q" & CStr(lipoka(3, gp_int)))
-                sw.WriteLine("V" & CStr(lipod(3, gp_int)))
-                sw.WriteLine("W" & CStr(lipos(0, gp_int)))
-                sw.WriteLine("Y" & CStr(lipos(1, gp_int)))
+                sw.WriteLine("L" & lipoka(1, gp_int))
+                sw.WriteLine("X" & lipoka(2, gp_int))
+                sw.WriteLine("A" & lipod(0, gp_int))
+                sw.WriteLine("B" & lipod(1, gp_int))
+                sw.WriteLine("U" & lipod(2, gp_int))
+                sw.WriteLine("Q" & lipoka(3, gp_int))
+                sw.WriteLine("V" & lipod(3, gp_int))
+                sw.WriteLine("W" & lipos(0, gp_int))
+                sw.WriteLine("Y" & lipos(1, gp_int))
                 sw.WriteLine("END")
             End If
             If cas1_short = 30 Then
                 If cas1_short = 30 Then
                     sw.WriteLine("POINT(P)")
                 End If
-                sw.WriteLine("L" & CStr(lipoka(1, gp_int)))
-                sw.WriteLine("X" & CStr(lipoka(2, gp_int)))
-                sw.WriteLine("Q" & CStr(lipoka(3, gp_int)))
-                sw.WriteLine("A" & CStr(lipod(0, gp_int)))
-                sw.WriteLine("B" & CStr(lipod(1, gp_int)))
+                sw.WriteLine("L" & lipoka(1, gp_int))
+                sw.WriteLine("X" & lipoka(2, gp_int))
+                sw.WriteLine("Q" & lipoka(3, gp_int))
+                sw.WriteLine("A" & lipod(0, gp_int))
+                sw.WriteLine("B" & lipod(1, gp_int))
                 sw.WriteLine("END")
             End If
 
@@ -303,17 +303,17 @@ Partial Public Class Form1
         Next
         ' K gives the number of LAYER blocks that follow, and P gives the number of CLAYER
         ' tree-centre layer blocks.
-        sw.WriteLine("K" & CStr(total_nlayers))
+        sw.WriteLine("K" & total_nlayers)
         If total_nlayers <> 0 Then
             For gp_int = 0 To total_nlayers - 1
                 sw.WriteLine("LAYER")
                 sw.WriteLine("M" & nlayers(gp_int))
-                sw.WriteLine("N" & CStr(nlayers_stata(gp_int)))
-                sw.WriteLine("O" & CStr(nlayers_count(gp_int)))
+                sw.WriteLine("N" & nlayers_stata(gp_int))
+                sw.WriteLine("O" & nlayers_count(gp_int))
                 sw.WriteLine("END")
             Next
         End If
-        sw.WriteLine("P" & CStr(tcent.Items.Count))
+        sw.WriteLine("P" & tcent.Items.Count)
         If tcent.Items.Count <> 0 Then
             For gp_int = 0 To tcent.Items.Count - 1
                 sw.WriteLine("CLAYER")
@@ -630,9 +630,9 @@ Partial Public Class Form1
             gv = 1
         End If
         If gv > 999 Then
-            get_kb = CStr(Int(gv / 1000)) & "," & Format(gv - Int(gv / 1000) * 1000, "000") & " KB"
+            get_kb = Int(gv / 1000) & "," & Format(gv - Int(gv / 1000) * 1000, "000") & " KB"
         Else
-            get_kb = CStr(gv) & " KB"
+            get_kb = gv & " KB"
         End If
     End Function
 
@@ -693,7 +693,7 @@ Partial Public Class Form1
         'sort by entity type
         ' circles first then points then inserts then lines/text by priority
 
-        tp = "Optimizing Entity Stack (" & CStr(lipoo_total) & _
+        tp = "Optimizing Entity Stack (" & lipoo_total & _
                                    " entities)" & nl
         If lipoo_total > 40000 Then
             tp = tp & "Please Wait - This process may take a few minutes and the" & nl
@@ -791,7 +791,7 @@ Partial Public Class Form1
         ' first remove inserts beyond range
         fr = scabb_ins()
         If fr <> 0 Then
-            MsgBox(CStr(fr) & " Block Insert positions removed as out of range!", MsgBoxStyle.Exclamation, "Block Insert Range Check")
+            MsgBox(fr & " Block Insert positions removed as out of range!", MsgBoxStyle.Exclamation, "Block Insert Range Check")
             remove_empty()
         End If
         Return 1

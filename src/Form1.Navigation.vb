@@ -103,7 +103,7 @@ Partial Public Class Form1
     Private Sub startup()
         ' Errors in any step are skipped and the next step runs.
         On Error Resume Next
-        show_met(CShort(1))
+        show_met(1)
         oapp_path = Reflection.Assembly.GetExecutingAssembly.Location
         oapp_path = remove_filename(oapp_path)
         changes = False
@@ -122,7 +122,7 @@ Partial Public Class Form1
         Call load_prefs()
         Call load_the_file_log()
         pzoom_rate = 12
-        dsp_scrna(CShort(0), "")
+        dsp_scrna(0, "")
         dsp_olab()
         p3.Enabled = False
         d_cursor()
@@ -199,7 +199,7 @@ Partial Public Class Form1
         Return True
     End Function
     Private Sub clr_shop()
-        show_met(CShort(1))
+        show_met(1)
         If rtf.Items.Count <> 0 Then rtf.Items.Clear()
         llab.Text = ""
         If tcent.Items.Count <> 0 Then tcent.Items.Clear()
@@ -223,7 +223,7 @@ Partial Public Class Form1
     Private Sub dsp_zall()
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
         dsp_all(load_map_x1, load_map_y1, load_map_x2, load_map_y2)
-        dsp_scrna(CShort(0), "")
+        dsp_scrna(0, "")
     End Sub
     Private Sub dsp_all(ByVal lx1 As Double, ByVal ly1 As Double, ByVal lx2 As Double, ByVal ly2 As Double)
         ' The zoom is the larger of the width and height ratios, so the whole area fits. An area
@@ -306,19 +306,19 @@ Partial Public Class Form1
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If lipoo_total = 0 Then Exit Sub
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
         ' Zoom out from this button happens only while last_widdy is above 40.
         If last_widdy > 40 Then
             zoomout()
-            dsp_scrna(CShort(0), "")
+            dsp_scrna(0, "")
         End If
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         If lipoo_total = 0 Then Exit Sub
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
         zoomin()
-        dsp_scrna(CShort(0), "")
+        dsp_scrna(0, "")
     End Sub
     Private Sub rtf_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtf.SelectedIndexChanged
         If ignore_rtf = True Then Exit Sub
@@ -369,7 +369,7 @@ Partial Public Class Form1
                 save_aqf_filename = remove_tag(ofd.FileName)
                 changes = True
             End If
-            show_met(CShort(0))
+            show_met(0)
             ' These run whether or not the load succeeded.
             p3.Enabled = True
             ignore_rtf = False
@@ -385,16 +385,16 @@ Partial Public Class Form1
             save_aqf_filename = sfd.FileName
             ' Controls are disabled for the whole save and enabled again afterwards.
             disableit(False)
-            dsp_scrna(CShort(9), "")
-            dsp_scrna(CShort(2), save_aqf_filename)
-            dsp_scrna(CShort(0), "")
+            dsp_scrna(9, "")
+            dsp_scrna(2, save_aqf_filename)
+            dsp_scrna(0, "")
             disableit(True)
         End If
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         If lipoo_total = 0 Then Exit Sub
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
         If rtf.SelectedIndex = -1 Then Exit Sub
         If tcent.Items.Count <> 0 Then
             For x1 = 0 To tcent.Items.Count - 1
@@ -409,14 +409,14 @@ Partial Public Class Form1
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         If lipoo_total = 0 Then Exit Sub
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
         pview_x = pview_x + scroll_rate
         dsp_scrna(0, "")
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         If lipoo_total = 0 Then Exit Sub
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
         pview_x = pview_x - scroll_rate
         dsp_scrna(0, "")
     End Sub
@@ -434,9 +434,9 @@ Partial Public Class Form1
         If e.Button = Windows.Forms.MouseButtons.Right Then
             If moge = 1 Then
                 zoomout()
-                dsp_scrna(CShort(0), "")
+                dsp_scrna(0, "")
                 moge = 1
-                dsp_mlab(CShort(1))
+                dsp_mlab(1)
                 Exit Sub
             End If
         End If
@@ -446,9 +446,9 @@ Partial Public Class Form1
                 pview_x = got_map_x
                 pview_y = got_map_y
                 zoomin()
-                dsp_scrna(CShort(0), "")
+                dsp_scrna(0, "")
                 moge = 1
-                dsp_mlab(CShort(1))
+                dsp_mlab(1)
                 Exit Sub
             End If
             If moge = 2 Then
@@ -456,9 +456,9 @@ Partial Public Class Form1
                 pview_x = got_map_x
                 pview_y = got_map_y
                 zoomin()
-                dsp_scrna(CShort(0), "")
+                dsp_scrna(0, "")
                 moge = 1
-                dsp_mlab(CShort(1))
+                dsp_mlab(1)
                 Exit Sub
             End If
             If moge = 103 Then
@@ -485,7 +485,7 @@ Partial Public Class Form1
                 hold_sview_yp = e.Y
                 copy_scrn()
                 moge = 4
-                dsp_mlab(CShort(4))
+                dsp_mlab(4)
                 Exit Sub
             End If
             If moge = 50 Then
@@ -498,7 +498,7 @@ Partial Public Class Form1
                 hold_sview_yp = e.Y
                 copy_scrn()
                 moge = 51
-                dsp_mlab(CShort(6))
+                dsp_mlab(6)
                 Exit Sub
             End If
         End If
@@ -507,28 +507,28 @@ Partial Public Class Form1
         If lipoo_total = 0 Then Exit Sub
         pview_y = pview_y - scroll_rate
         moge = 1
-        dsp_mlab(CShort(1))
-        dsp_scrna(CShort(0), "")
+        dsp_mlab(1)
+        dsp_scrna(0, "")
     End Sub
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         If lipoo_total = 0 Then Exit Sub
         pview_y = pview_y + scroll_rate
         moge = 1
-        dsp_mlab(CShort(1))
-        dsp_scrna(CShort(0), "")
+        dsp_mlab(1)
+        dsp_scrna(0, "")
     End Sub
     Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        dsp_scrna(CShort(0), "")
+        dsp_scrna(0, "")
     End Sub
     Private Sub ToolStripMenuItem1_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem1.DragLeave
 
     End Sub
     Private Sub dsp_olab()
         tp = ""
-        tp = tp & "Total AQF Entities: " & CStr(tota_linez + tota_pointz + tota_circlez + tota_inserts) & nl
+        tp = tp & "Total AQF Entities: " & tota_linez + tota_pointz + tota_circlez + tota_inserts & nl
         ' The size estimate is 32 bytes per entity in thousands. 2500 entities give 80000 bytes,
         ' shown as 80k.
-        tp = tp & "Total AQF Memory: " & CStr(Math.Round(CDbl(((tota_linez + tota_pointz + tota_circlez + tota_inserts) * 32)) / 1000, 0)) & "k"
+        tp = tp & "Total AQF Memory: " & Math.Round((tota_linez + tota_pointz + tota_circlez + tota_inserts) * 32 / 1000, 0) & "k"
         olab.Text = tp
     End Sub
     Private Sub dsp_mlab(ByVal o As Short)
@@ -548,7 +548,7 @@ Partial Public Class Form1
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         If lipoo_total = 0 Then Exit Sub
         moge = 2
-        dsp_mlab(CShort(2))
+        dsp_mlab(2)
         x_cursor()
     End Sub
     Private Sub pb_main_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pb_main.Click
@@ -557,7 +557,7 @@ Partial Public Class Form1
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         If lipoo_total = 0 Then Exit Sub
         moge = 3
-        dsp_mlab(CShort(3))
+        dsp_mlab(3)
         x_cursor()
     End Sub
     Private Sub pb_main_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pb_main.MouseUp
@@ -574,7 +574,7 @@ Partial Public Class Form1
             pview_x = pview_x + x1
             pview_y = pview_y + y1
             moge = 1
-            dsp_scrna(CShort(0), "")
+            dsp_scrna(0, "")
             d_cursor()
             Exit Sub
         End If
@@ -605,9 +605,9 @@ Partial Public Class Form1
                     dsp_all(hold_view_x2, hold_view_y2, hold_view_x, hold_view_y)
                 End If
             End If
-            dsp_scrna(CShort(0), "")
+            dsp_scrna(0, "")
             moge = 1
-            dsp_mlab(CShort(1))
+            dsp_mlab(1)
         End If
         If moge = 51 Then
             ' moge is 0 while the erase runs, so no MouseDown branch matches until it is set back
@@ -630,7 +630,7 @@ Partial Public Class Form1
             If hold_view_x2 = hold_view_x Or hold_view_y2 = hold_view_y Then
                 'skip
             Else
-                dsp_scrna(CShort(6), "")
+                dsp_scrna(6, "")
 
                 If MsgBox("Do you wish to continue and Erase the selected Entities?" & nl & nl & "Select the Yes to continue with Erase", MsgBoxStyle.YesNo, "Erase Entities") = MsgBoxResult.Yes Then
                     ' The erase counters are cleared before the erase draw. After removal, the
@@ -640,7 +640,7 @@ Partial Public Class Form1
                     erase_p_count = 0
                     erase_l_count = 0
                     erase_b_count = 0
-                    dsp_scrna(CShort(5), "")
+                    dsp_scrna(5, "")
                     remove_empty()
                     reset_unitz()
                     set_limits()
@@ -649,9 +649,9 @@ Partial Public Class Form1
                     recount_layer_ents()
                 End If
             End If
-            dsp_scrna(CShort(0), "")
+            dsp_scrna(0, "")
             moge = 1
-            dsp_mlab(CShort(1))
+            dsp_mlab(1)
         End If
         If moge = 4 Then
             moge = 0
@@ -674,15 +674,15 @@ Partial Public Class Form1
             Else
                 dsp_all(hold_view_x2, hold_view_y2, hold_view_x, hold_view_y)
             End If
-            dsp_scrna(CShort(0), "")
+            dsp_scrna(0, "")
             moge = 1
-            dsp_mlab(CShort(1))
+            dsp_mlab(1)
         End If
         ' These last steps run after every branch above, so any button release ends a window or
         ' drag mode and returns to mode 1.
         d_cursor()
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
 
     End Sub
     Private Sub pb_main_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pb_main.MouseMove
@@ -703,11 +703,11 @@ Partial Public Class Form1
                 If pview_y = pview_y + y1 Then Exit Sub
                 pview_x = pview_x + x1
                 pview_y = pview_y + y1
-                dsp_scrna(CShort(0), "")
+                dsp_scrna(0, "")
             Else
                 pview_x = pview_x + x1
                 pview_y = pview_y + y1
-                dsp_scrna(CShort(0), "")
+                dsp_scrna(0, "")
             End If
             Exit Sub
         End If
@@ -722,13 +722,13 @@ Partial Public Class Form1
         If lipoo_total = 0 Then Exit Sub
         dsp_zall()
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
     End Sub
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         'REMOVE
         If lipoo_total = 0 Then Exit Sub
         moge = 1
-        dsp_mlab(CShort(1))
+        dsp_mlab(1)
         If tcent.Items.Count = 0 Then Exit Sub
         ' Nothing is removed unless a tree-centre layer is selected.
         If tcent.SelectedIndex < 0 Then Exit Sub
@@ -774,6 +774,6 @@ Partial Public Class Form1
     Private Sub CutNewPlanToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If lipoo_total = 0 Then Exit Sub
         moge = 103
-        dsp_mlab(CShort(103))
+        dsp_mlab(103)
     End Sub
 End Class

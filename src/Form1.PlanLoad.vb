@@ -288,7 +288,7 @@ Partial Public Class Form1
             ' count is too low.
             tp = sr.ReadLine  ' set S to total_arkd_items
             ' every item takes more than one byte of the file
-            against = CInt(Math.Max(0, Math.Min(Val(tp), CDbl(sr.BaseStream.Length))))
+            against = CInt(Math.Max(0, Math.Min(Val(tp), sr.BaseStream.Length)))
             tp = sr.ReadLine ' C	0.8164209
             tp = sr.ReadLine ' E	1
             load_map_x1 = Val(tp)
@@ -399,7 +399,7 @@ Partial Public Class Form1
                                 If state = 11 Then s_count = s_count + 1
                                 ' CShort throws OverflowException for layer, X or Q values outside
                                 ' -32768 to 32767.
-                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(0, gp_int) = state
                                 lipoka(1, gp_int) = CShort(y3)    ' layer
                                 lipoka(2, gp_int) = CShort(x4)
                                 lipoka(3, gp_int) = CShort(x5)
@@ -411,7 +411,7 @@ Partial Public Class Form1
                                 gp_int = gp_int + 1
                             End If
                             If state = 30 Then
-                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(0, gp_int) = state
                                 lipoka(1, gp_int) = CShort(y3)    ' layer
                                 lipoka(2, gp_int) = CShort(x4)
                                 lipoka(3, gp_int) = CShort(x5)
@@ -424,7 +424,7 @@ Partial Public Class Form1
                                 gp_int = gp_int + 1
                             End If
                             If state = 20 Or state = 21 Or state = 22 Or state = 23 Then
-                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(0, gp_int) = state
                                 lipoka(1, gp_int) = CShort(y3)    ' layer
                                 lipoka(2, gp_int) = CShort(x4)
                                 lipoka(3, gp_int) = CShort(x5)
@@ -439,7 +439,7 @@ Partial Public Class Form1
                                 gp_int = gp_int + 1
                             End If
                             If state = 50 Then
-                                lipoka(0, gp_int) = CShort(state)
+                                lipoka(0, gp_int) = state
                                 lipoka(1, gp_int) = CShort(y3)    ' layer
                                 lipoka(2, gp_int) = CShort(x4)
                                 lipoka(3, gp_int) = CShort(x5)
@@ -811,7 +811,7 @@ Partial Public Class Form1
         ' The unit and the file tags are shown only when dx is 0; any other value shows the name
         ' and version alone.
         If dx = 0 Then
-            Me.Text = Me.Text & "  1 AutoCAD Unit = " & CStr(load_orga_unit) & "mm"
+            Me.Text = Me.Text & "  1 AutoCAD Unit = " & load_orga_unit & "mm"
             If dxf_tag <> "" Then Me.Text = Me.Text & "   " & dxf_tag
             If pbs_tag <> "" Then Me.Text = Me.Text & "   " & pbs_tag
         End If
