@@ -216,8 +216,8 @@ Partial Public Class Form1
     Private Sub get_xy_pos(ByVal angle As Double, ByVal length As Double)
         ' return a modified x/y position
 
-        px1 = Math.Sin(angle * 0.01745329238474369) * length
-        py1 = Math.Cos(angle * 0.01745329238474369) * length
+        px1 = Math.Sin(angle * one_degree) * length
+        py1 = Math.Cos(angle * one_degree) * length
 
     End Sub
 
