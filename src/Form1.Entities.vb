@@ -13,7 +13,7 @@ Partial Public Class Form1
         ' 0=plan n  4 = blank for biggus print 5 = erase entities 6 = reload as blue
         ' 9=read pb file to count stats!
 
-        Dim dc As Integer = 250, g3i As Int32, g3j As Int32 ' x loc
+        Dim dc As Integer = 250
 
         ' Application.DoEvents inside the entity loop lets UI events run in the middle of a pass,
         ' and those events can call dspar again. This flag makes any nested call return at once.
@@ -40,9 +40,7 @@ Partial Public Class Form1
             pre_count = 0
         End If
 
-        g3i = -1
-        g3j = -1
-        Dim cvb As Short, cvbi As Short, hi As Boolean = True
+        Dim cvb As Short, cvbi As Short
         If sabba = 0 Or sabba = 4 Then  ' ... is a clear request ?
             set_clear_scr(False)
             ' When all four bounds are zero no map extent is loaded, so there is nothing to clear
@@ -127,7 +125,6 @@ Partial Public Class Form1
         For cvbi = 0 To cvb - 1
             For gp_int = 0 To lipoo_total - 1
                 via = False
-                hi = True
                 ' do a layer display check here
                 If lipoka(1, gp_int) >= 0 Then
                     ' Does it have a entity ?

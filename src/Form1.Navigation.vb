@@ -215,9 +215,6 @@ Partial Public Class Form1
             ' nlayers_stata.
             rtf.Items.Add(nlayers(cas1_short), nlayers_stata(cas1_short))
         Next cas1_short
-        Dim qu As Short
-
-        qu = 0
 
     End Sub
     Private Sub dsp_zall()
@@ -688,8 +685,6 @@ Partial Public Class Form1
     Private Sub pb_main_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pb_main.MouseMove
         If lipoo_total = 0 Then Exit Sub
         If moge = 300 Then
-            Dim dilt As Single
-            dilt = scroll_rate
             x1 = midd_x - e.X
             y1 = midd_y - e.Y
             midd_x = e.X

@@ -270,12 +270,9 @@ Partial Public Class Form1
         ' note, the layer names are stored in nlayers
 
         Dim dxf_inx1 As Integer = 0
-        Dim s_count As Integer
 
         fayer = ""
         lxcenter = False
-
-        s_count = 0
 
         sr = New IO.StreamReader(IO.File.Open(buv, IO.FileMode.Open))
         Try
@@ -396,7 +393,6 @@ Partial Public Class Form1
                                 tcent.Items.Add(fayer)
                             End If
                             If state = 10 Or state = 11 Or state = 12 Then
-                                If state = 11 Then s_count = s_count + 1
                                 ' CShort throws OverflowException for layer, X or Q values outside
                                 ' -32768 to 32767.
                                 lipoka(0, gp_int) = state
