@@ -1,33 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region "Decls"
-
-    ' misc variables
-    ' rectangle variables
-    ' dxf file handler
-    ' variables used for loading the dxf
-
-    ' opimisation
-
-    ' moge value
-
-    ' version
-
-    ' bitmap and graphic canvas
-
-    ' running, map colour, pen
-    ' units
-
-    ' progress display
-
-    ' general purpose counters
-
-    ' coordinate holders
-
-#End Region
-
-
     ''' <summary>
     ''' Compacts the item arrays in place, keeping only items whose type code in lipoka(0) is not 0.
     ''' The write index p never passes the read index, so no entry is overwritten before it has been
@@ -636,8 +609,6 @@ Partial Public Class Form1
 
     End Sub
 
-#Region "Page 2"
-
     ''' <summary>
     ''' Rebuilds the screen bitmap from the saved s_bit and draws the selection rectangle over it.
     ''' s_bit must already exist, or DrawImage throws.
@@ -843,7 +814,5 @@ Partial Public Class Form1
         End If
 
     End Sub
-
-#End Region
 
 End Class
