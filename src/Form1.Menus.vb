@@ -328,7 +328,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub Ss1ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mi_slot1.Click
+    Private Sub mi_slot1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mi_slot1.Click
         loagup(file_loga(0))
     End Sub
 

@@ -327,11 +327,11 @@ Partial Public Class Form1
     End Sub
     Private Function chk_load_change() As Boolean
         'True cancel Loda
-        Dim ajxu As Short
+        Dim ra As Short
         ' Returns True when the user declines, meaning the load should be cancelled.
         If lipoo_total <> 0 And changes = True Then
-            ajxu = MsgBox("You have made changes." & nl & nl & "You can save the current drawing and settings as a PlanBuilder File for future use." & nl & nl & "Select the Yes Selector to continue Load File.", MsgBoxStyle.YesNo, "Load File")
-            If ajxu = MsgBoxResult.No Then
+            ra = MsgBox("You have made changes." & nl & nl & "You can save the current drawing and settings as a PlanBuilder File for future use." & nl & nl & "Select the Yes Selector to continue Load File.", MsgBoxStyle.YesNo, "Load File")
+            If ra = MsgBoxResult.No Then
                 Return True
             End If
         End If

@@ -227,10 +227,10 @@ Partial Public Class Form1
     Friend Function load_pb_file(ByVal buv As String)
 
         Dim error_count As Short = 0
-        Dim lxcenter As Boolean
-        Dim fayer As String
+        Dim layer_on As Boolean
+        Dim layer_name As String
         Dim state As Short = 0
-        Dim against As Integer = 0
+        Dim item_total As Integer = 0
         Me.pbar.Value = 0
 
         ' reset all opimisation variables
@@ -244,8 +244,8 @@ Partial Public Class Form1
 
         Dim dxf_inx1 As Integer = 0
 
-        fayer = ""
-        lxcenter = False
+        layer_name = ""
+        layer_on = False
 
         sr = New IO.StreamReader(IO.File.Open(buv, IO.FileMode.Open))
         Try
@@ -258,7 +258,7 @@ Partial Public Class Form1
             ' count is too low.
             tp = sr.ReadLine  ' set S to total_arkd_items
             ' every item takes more than one byte of the file
-            against = CInt(Math.Max(0, Math.Min(Val(tp), sr.BaseStream.Length)))
+            item_total = CInt(Math.Max(0, Math.Min(Val(tp), sr.BaseStream.Length)))
             tp = sr.ReadLine ' C	0.8164209
             tp = sr.ReadLine ' E	1
             load_map_x1 = Val(tp)
@@ -271,9 +271,9 @@ Partial Public Class Form1
             tp = sr.ReadLine ' T	0.0001
             tp = sr.ReadLine ' G	0.0001
             gp_int = 0
-            ReDim lipod(0 To 3, 0 To against)
-            ReDim lipoka(0 To 3, 0 To against)
-            ReDim lipos(0 To 1, 0 To against)
+            ReDim lipod(0 To 3, 0 To item_total)
+            ReDim lipoka(0 To 3, 0 To item_total)
+            ReDim lipos(0 To 1, 0 To item_total)
 
             ' x5 is left out of this reset, so the first item keeps whatever x5 held before the call.
             x1 = 0 : y1 = 0 : x2 = 0 : y2 = 0 : x3 = 0 : y3 = 0 : x4 = -1 : y4 = 0 : z1 = 0
@@ -357,13 +357,13 @@ Partial Public Class Form1
                                     ReDim Preserve nlayers_stata(0 To dxf_inx1)
                                     ReDim Preserve nlayers_count(0 To dxf_inx1)
                                 End If
-                                nlayers(dxf_inx1) = fayer
-                                nlayers_stata(dxf_inx1) = lxcenter
+                                nlayers(dxf_inx1) = layer_name
+                                nlayers_stata(dxf_inx1) = layer_on
                                 nlayers_count(dxf_inx1) = CInt(x1)
                                 dxf_inx1 = dxf_inx1 + 1
                             End If
                             If state = 5 Then
-                                tcent.Items.Add(fayer)
+                                tcent.Items.Add(layer_name)
                             End If
                             If state = 10 Or state = 11 Or state = 12 Then
                                 ' CShort throws OverflowException for layer, X or Q values outside
@@ -440,10 +440,10 @@ Partial Public Class Form1
                         If Mid(tp, 1, 1) = "L" Then y3 = Val(Mid(tp, 2))
                         If Mid(tp, 1, 1) = "X" Then x4 = Val(Mid(tp, 2))
                         If Mid(tp, 1, 1) = "Q" Then x5 = Val(Mid(tp, 2))
-                        If Mid(tp, 1, 1) = "M" Then fayer = Mid(tp, 2)
+                        If Mid(tp, 1, 1) = "M" Then layer_name = Mid(tp, 2)
                         ' CBool throws InvalidCastException unless the text is a boolean word or a
                         ' number.
-                        If Mid(tp, 1, 1) = "N" Then lxcenter = CBool(Mid(tp, 2))
+                        If Mid(tp, 1, 1) = "N" Then layer_on = CBool(Mid(tp, 2))
                         If Mid(tp, 1, 1) = "O" Then x1 = Val(Mid(tp, 2))
                         If Mid(tp, 1, 1) = "U" Then x2 = Val(Mid(tp, 2))
                         If Mid(tp, 1, 1) = "V" Then y2 = Val(Mid(tp, 2))
